@@ -53,7 +53,8 @@ Public Class FormTests
         Return layout & vbCrLf & record.Replace(",", vbCrLf) & vbCrLf
     End Function
 
-    Private Shared Function StartServer() As Process
+    ' Opens the window with the stand-in listening, runs the test on it, then stops the stand-in.
+    Private Shared Sub WithServer(test As Action(Of Form))
         Dim server As New Process()
         server.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LabelServer.exe") & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
@@ -61,13 +62,16 @@ Public Class FormTests
         AddHandler server.OutputDataReceived, Sub(sender, e) If e.Data IsNot Nothing AndAlso e.Data.StartsWith("listening") Then listening.Set()
         server.Start()
         server.BeginOutputReadLine()
-        Assert.True(listening.WaitOne(20000), "the stand-in did not start listening")
-        Return server
-    End Function
-
-    Private Shared Sub StopServer(server As Process)
-        server.Kill()
-        server.WaitForExit()
+        Try
+            Assert.True(listening.WaitOne(20000), "the stand-in did not start listening")
+            Using form As New MLV6EnterpriseSocketSample.frmMain()
+                form.Show()
+                test(form)
+            End Using
+        Finally
+            server.Kill()
+            server.WaitForExit()
+        End Try
     End Sub
 
     <Fact>
@@ -102,10 +106,8 @@ Public Class FormTests
 
     <Fact>
     Public Sub ServerPrintOfCsvFilePollsUntilDone()
-        Dim server As Process = StartServer()
-        Try
-            Using form As New MLV6EnterpriseSocketSample.frmMain()
-                form.Show()
+        WithServer(
+            Sub(form)
                 Find(Of ComboBox)(form, "cmbSType").SelectedIndex = 1
                 Find(Of TextBox)(form, "txtSData").Text = CsvFile("A,1", "B,2")
                 Assert.EndsWith(": 発行完了", Assert.Single(Click(form, "btnServerPrint")))
@@ -117,18 +119,13 @@ Public Class FormTests
                 Assert.Equal("送信: GS" & vbTab & opReply(2) & vbTab & "2", lines(2))
                 Assert.Equal("受信: GS" & vbTab & "11" & vbTab & opReply(2) & vbTab & "2", lines(3))
                 Assert.Equal("受信: GS" & vbTab & "0" & vbTab & opReply(2) & vbTab & "2", lines(4))
-            End Using
-        Finally
-            StopServer(server)
-        End Try
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub ServerPrintRefusedSendsNoStatusQuery()
-        Dim server As Process = StartServer()
-        Try
-            Using form As New MLV6EnterpriseSocketSample.frmMain()
-                form.Show()
+        WithServer(
+            Sub(form)
                 Find(Of TextBox)(form, "txtSLayoutFile").Text = ""
                 Dim shown As String = Assert.Single(Click(form, "btnServerPrint"))
                 Dim lines() As String = Log(form)
@@ -136,18 +133,13 @@ Public Class FormTests
                 Dim code As String = lines(1).Split(ChrW(9))(1)
                 Assert.NotEqual("0", code)
                 Assert.EndsWith(": 発行処理エラー(Output)" & vbCrLf & code, shown)
-            End Using
-        Finally
-            StopServer(server)
-        End Try
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub ClientPrintC0SavesAllRecordsInOrder()
-        Dim server As Process = StartServer()
-        Try
-            Using form As New MLV6EnterpriseSocketSample.frmMain()
-                form.Show()
+        WithServer(
+            Sub(form)
                 Find(Of ComboBox)(form, "cmbCType").SelectedIndex = 1
                 Find(Of TextBox)(form, "txtCData").Text = CsvFile("A,1", "B,2")
                 Dim saved As String = Path.Combine(workFolder, "saved.bin")
@@ -156,28 +148,20 @@ Public Class FormTests
                 Dim sent() As String = Log(form).Where(Function(l) l.StartsWith("送信: GC")).Select(Function(l) l.Split(ChrW(9))(2)).ToArray()
                 Assert.Equal({"1", "2"}, sent)
                 Assert.Equal(PrinterCommand("sample1.mllayx", "A,1") & PrinterCommand("sample1.mllayx", "B,2"), System.IO.File.ReadAllText(saved))
-            End Using
-        Finally
-            StopServer(server)
-        End Try
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub ClientPrintC1ShowsBase64InLogOnly()
-        Dim server As Process = StartServer()
-        Try
-            Using form As New MLV6EnterpriseSocketSample.frmMain()
-                form.Show()
+        WithServer(
+            Sub(form)
                 Find(Of ComboBox)(form, "cmbCCommandType").SelectedIndex = 1
                 Find(Of TextBox)(form, "txtCData").Text = "A,1" & vbCrLf & "B,2"
                 Assert.Empty(Click(form, "btnCliantPrint"))
                 Dim replies() As String = Log(form).Where(Function(l) l.StartsWith("受信: GC")).Select(Function(l) l.Split(ChrW(9))(4)).ToArray()
                 Assert.Equal({PrinterCommand("sample1.mllayx", "A,1"), PrinterCommand("sample1.mllayx", "B,2")},
                              replies.Select(Function(r) Text.Encoding.UTF8.GetString(Convert.FromBase64String(r))))
-            End Using
-        Finally
-            StopServer(server)
-        End Try
+            End Sub)
     End Sub
 
     <Fact>
