@@ -233,86 +233,93 @@ Public Class frmMain
     Private Function TCPClient(sendBytes As Byte()) As ResponseData
         Dim result As New ResponseData
         ' Each request opens a new connection.
-        Dim client As New TcpClient
-        ' An empty commandType is the failure signal callers test; the message box has already
-        ' been shown, so they stop silently.
-        result.commandType = ""
+        Using client As New TcpClient
+            ' An empty commandType is the failure signal callers test; the message box has already
+            ' been shown, so they stop silently.
+            result.commandType = ""
 
-        'Online
-        Try
-            client.Connect(SERVER_IP, SERVER_PORT)
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "サーバー接続エラー")
-            Return result
-        End Try
+            'Online
+            Try
+                client.Connect(SERVER_IP, SERVER_PORT)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "サーバー接続エラー")
+                Return result
+            End Try
 
-        'Open stream
-        Dim ns As NetworkStream
-        Try
-            ns = client.GetStream()
-            ns.Write(sendBytes, 0, sendBytes.Length)
-            ns.Flush()
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "リクエスト送信エラー")
-            Return result
-        End Try
+            'Open stream
+            Dim ns As NetworkStream
+            Try
+                ns = client.GetStream()
+                ns.Write(sendBytes, 0, sendBytes.Length)
+                ns.Flush()
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "リクエスト送信エラー")
+                Return result
+            End Try
 
-        Application.DoEvents()
+            Application.DoEvents()
 
-        'Read reply
-        Dim ms As New MemoryStream()
-        ' A VB upper bound of 256 makes this buffer 257 bytes.
-        Dim resBytes As Byte() = New Byte(256) {}
-        client.ReceiveTimeout = 3000
-        Try
-            Dim resSize As Integer
-            Do
-                resSize = ns.Read(resBytes, 0, resBytes.Length)
+            'Read reply
+            Dim ms As New MemoryStream()
+            ' A VB upper bound of 256 makes this buffer 257 bytes.
+            Dim resBytes As Byte() = New Byte(256) {}
+            client.ReceiveTimeout = 3000
+            Try
+                Dim resSize As Integer
+                Do
+                    resSize = ns.Read(resBytes, 0, resBytes.Length)
 
-                If (resSize = 0) Then
-                    MsgBox("サーバーから切断されました。", MsgBoxStyle.Exclamation, "サーバー接続エラー")
-                    Return result
+                    If (resSize = 0) Then
+                        MsgBox("サーバーから切断されました。", MsgBoxStyle.Exclamation, "サーバー接続エラー")
+                        Return result
+                    End If
+
+                    ms.Write(resBytes, 0, resSize)
+                    'データがある限り、またETXを受信するまで読み取りを繰り返す
+                Loop While (ns.DataAvailable = True) OrElse Array.IndexOf(ms.ToArray(), CByte(&H3S)) < 0
+
+                Dim receiveData As String = enc.GetString(ms.ToArray())
+                ' Drops the leading STX and cuts at the first ETX, e.g. STX "GS<tab>0<tab>12<tab>1"
+                ' ETX becomes "GS<tab>0<tab>12<tab>1"; a reply with no ETX ends in the read timeout,
+                ' which the catch below reports.
+                receiveData = receiveData.Substring(1, receiveData.IndexOf(ChrW(&H3S)) - 1)
+
+                Dim lab() As String
+                lab = receiveData.Split(vbTab)
+
+                txtResponse.AppendText("受信: " + receiveData + vbCrLf)
+
+                result.commandType = lab(0)
+                ' Text is converted to Integer implicitly, so a non-numeric field or a missing tab
+                ' field throws and ends in the catch with an empty commandType.
+                result.responseCode = lab(1)
+                result.idNumber = lab(2)
+                result.recodeNumber = lab(3)
+                If result.commandType = "GC" Then
+                    result.printerCommandText = lab(4)
+                    If IsNumeric(result.printerCommandText) Then
+                        ' For GC, the fifth field is the byte count; an upper bound of count - 1 gives
+                        ' exactly count bytes.
+                        ReDim result.printerCommand(CInt(result.printerCommandText) - 1)
+                        ' The payload may arrive after the header, in several pieces.
+                        Do While ms.Length < receiveData.Length + 2 + result.printerCommand.Length
+                            resSize = ns.Read(resBytes, 0, resBytes.Length)
+                            If (resSize = 0) Then Exit Do
+                            ms.Write(resBytes, 0, resSize)
+                        Loop
+                        ' The payload starts after STX, the header text and ETX, hence
+                        ' receiveData.Length + 2; this offset counts characters, so it matches the
+                        ' byte position only while the header is single-byte text.
+                        Array.Copy(ms.ToArray(), receiveData.Length + 2, result.printerCommand, 0, CInt(result.printerCommandText))
+                    End If
                 End If
 
-                ms.Write(resBytes, 0, resSize)
-                'データがある限り読み取りを繰り返す
-            Loop While (ns.DataAvailable = True)
-
-            Dim receiveData As String = enc.GetString(ms.ToArray())
-            ' Drops the leading STX and cuts at the first ETX, e.g. STX "GS<tab>0<tab>12<tab>1"
-            ' ETX becomes "GS<tab>0<tab>12<tab>1"; with no ETX the length is negative and the
-            ' catch below reports it.
-            receiveData = receiveData.Substring(1, receiveData.IndexOf(ChrW(&H3S)) - 1)
-
-            Dim lab() As String
-            lab = receiveData.Split(vbTab)
-
-            txtResponse.AppendText("受信: " + receiveData + vbCrLf)
-
-            result.commandType = lab(0)
-            ' Text is converted to Integer implicitly, so a non-numeric field or a missing tab
-            ' field throws and ends in the catch with an empty commandType.
-            result.responseCode = lab(1)
-            result.idNumber = lab(2)
-            result.recodeNumber = lab(3)
-            If result.commandType = "GC" Then
-                result.printerCommandText = lab(4)
-                If IsNumeric(result.printerCommandText) Then
-                    ' For GC, the fifth field is the byte count; an upper bound of count - 1 gives
-                    ' exactly count bytes.
-                    ReDim result.printerCommand(CInt(result.printerCommandText) - 1)
-                    ' The payload starts after STX, the header text and ETX, hence
-                    ' receiveData.Length + 2; this offset counts characters, so it matches the
-                    ' byte position only while the header is single-byte text.
-                    Array.Copy(ms.ToArray(), receiveData.Length + 2, result.printerCommand, 0, CInt(result.printerCommandText))
-                End If
-            End If
-
-            Return result
-        Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "レスポンス受信エラー")
-            Return result
-        End Try
+                Return result
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "レスポンス受信エラー")
+                Return result
+            End Try
+        End Using
     End Function
 
 End Class

@@ -53,6 +53,37 @@ Public Class FormTests
         Return layout & vbCrLf & record.Replace(",", vbCrLf) & vbCrLf
     End Function
 
+    ' Listens in place of the stand-in and answers each connection with the next reply, written in its pieces
+    ' 300 ms apart; then notes whether the client closed the connection. Returns what stops it.
+    Private Shared Function Serve(closed As List(Of Boolean), ParamArray replies()() As String) As Action
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 1024)
+        listener.Start()
+        Dim server As New Threading.Thread(
+            Sub()
+                Try
+                    For Each reply() As String In replies
+                        Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                            Dim stream As Net.Sockets.NetworkStream = client.GetStream()
+                            stream.ReadTimeout = 8000
+                            stream.Read(New Byte(1023) {}, 0, 1024)
+                            For Each piece As String In reply
+                                Threading.Thread.Sleep(300)
+                                stream.Write(Text.Encoding.UTF8.GetBytes(piece), 0, Text.Encoding.UTF8.GetByteCount(piece))
+                            Next
+                            closed.Add(stream.Read(New Byte(0) {}, 0, 1) = 0)
+                        End Using
+                    Next
+                Catch ex As Exception
+                    ' A reply the client never asked for, or a connection it left open until the timeout.
+                End Try
+            End Sub)
+        server.Start()
+        Return Sub()
+                   listener.Stop()
+                   server.Join()
+               End Sub
+    End Function
+
     ' Opens the window with the stand-in listening, runs the test on it, then stops the stand-in.
     Private Shared Sub WithServer(test As Action(Of Form))
         Dim server As New Process()
@@ -149,6 +180,21 @@ Public Class FormTests
                 Assert.Equal({"1", "2"}, sent)
                 Assert.Equal(PrinterCommand("sample1.mllayx", "A,1") & PrinterCommand("sample1.mllayx", "B,2"), System.IO.File.ReadAllText(saved))
             End Sub)
+        ' Replies that arrive in pieces: the header cut before its ETX, the printer command apart from its header.
+        Using form As New MLV6EnterpriseSocketSample.frmMain()
+            form.Show()
+            Dim closed As New List(Of Boolean)
+            Dim stopServer As Action = Serve(closed, {ChrW(2) & "MC" & vbTab & "0", vbTab & "7" & vbTab & "1" & ChrW(3)},
+                                                     {ChrW(2) & "GC" & vbTab & "0" & vbTab & "7" & vbTab & "1" & vbTab & "4" & ChrW(3), "AB", "CD"})
+            Dim saved As String = Path.Combine(workFolder, "pieces.bin")
+            Try
+                Assert.Equal({"save: PrinterCommand.bin"}, Click(form, "btnCliantPrint", saved))
+            Finally
+                stopServer()
+            End Try
+            Assert.Equal("ABCD", System.IO.File.ReadAllText(saved))
+            Assert.Equal({True, True}, closed)
+        End Using
     End Sub
 
     <Fact>
@@ -171,25 +217,15 @@ Public Class FormTests
             ' Nothing listening.
             Assert.StartsWith("サーバー接続エラー: ", Assert.Single(Click(form, "btnServerPrint")))
             Assert.True(Find(Of Button)(form, "btnServerPrint").Enabled AndAlso Find(Of Button)(form, "btnCliantPrint").Enabled)
-            ' A reply with no ETX.
-            Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 1024)
-            listener.Start()
-            Dim broken As New Threading.Thread(
-                Sub()
-                    Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
-                        Dim stream As Net.Sockets.NetworkStream = client.GetStream()
-                        stream.Read(New Byte(1023) {}, 0, 1024)
-                        stream.Write({2, 77, 67, 9, 48}, 0, 5)
-                        Threading.Thread.Sleep(1000)
-                    End Using
-                End Sub)
-            broken.Start()
+            ' A reply with no ETX: the client gives up when its read times out, and closes the connection.
+            Dim closed As New List(Of Boolean)
+            Dim stopServer As Action = Serve(closed, {ChrW(2) & "MC" & vbTab & "0"})
             Try
                 Assert.StartsWith("レスポンス受信エラー: ", Assert.Single(Click(form, "btnCliantPrint")))
             Finally
-                broken.Join()
-                listener.Stop()
+                stopServer()
             End Try
+            Assert.Equal({True}, closed)
             Assert.True(Find(Of Button)(form, "btnServerPrint").Enabled AndAlso Find(Of Button)(form, "btnCliantPrint").Enabled)
         End Using
     End Sub
