@@ -187,6 +187,7 @@ Public Class FormTests
             Dim stopServer As Action = Serve(closed, {ChrW(2) & "MC" & vbTab & "0", vbTab & "7" & vbTab & "1" & ChrW(3)},
                                                      {ChrW(2) & "GC" & vbTab & "0" & vbTab & "7" & vbTab & "1" & vbTab & "4" & ChrW(3), "AB", "CD"})
             Dim saved As String = Path.Combine(workFolder, "pieces.bin")
+            System.IO.File.Delete(saved)
             Try
                 Assert.Equal({"save: PrinterCommand.bin"}, Click(form, "btnCliantPrint", saved))
             Finally
