@@ -87,13 +87,13 @@ Public Class frmMain
     Private Sub ServerPrint()
         ' Fields are tab-separated inside STX and ETX; & turns the Integer index into text, where
         ' + would try numeric addition.
-        Dim command As String = ChrW(&H2S) + "OP" + vbTab +
+        Dim command As String = ChrW(&H2) + "OP" + vbTab +
                                  txtSLayoutFile.Text + vbTab &
                                  cmbSType.SelectedIndex & vbTab +
                                  txtSData.Text + vbTab +
                                  txtSParam.Text + vbTab +
                                  txtSPrinterDriver.Text +
-                                 ChrW(&H3S)
+                                 ChrW(&H3)
         txtResponse.AppendText("送信: " + command + vbCrLf)
         Dim result As ResponseData = TCPClient(enc.GetBytes(command))
 
@@ -105,7 +105,7 @@ Public Class frmMain
 
             System.Threading.Thread.Sleep(300)
 
-            command = ChrW(&H2S) + "GS" + vbTab + result.idNumber + vbTab & result.recodeNumber & ChrW(&H3S)
+            command = ChrW(&H2) + "GS" + vbTab + result.idNumber + vbTab & result.recodeNumber & ChrW(&H3)
             txtResponse.AppendText("送信: " + command + vbCrLf)
             ' Polls every 300 ms on the UI thread while the code is 5, 11 or 60, with no retry
             ' limit.
@@ -151,12 +151,12 @@ Public Class frmMain
     ''' クライアント印字処理
     ''' </summary>
     Private Sub ClientPrint()
-        Dim command As String = ChrW(&H2S) + "MC" + vbTab +
+        Dim command As String = ChrW(&H2) + "MC" + vbTab +
                                  Me.txtCLayoutFile.Text + vbTab &
                                  Me.cmbCType.SelectedIndex & vbTab +
                                  Me.txtCData.Text + vbTab +
                                  Me.txtCParam.Text + vbTab +
-                                 Me.cmbCCommandType.Text.Substring(0, 2) + ChrW(&H3S)
+                                 Me.cmbCCommandType.Text.Substring(0, 2) + ChrW(&H3)
         txtResponse.AppendText("送信: " + command + vbCrLf)
         Dim result As ResponseData = TCPClient(enc.GetBytes(command))
 
@@ -175,7 +175,7 @@ Public Class frmMain
             ' empty.
             For i = 1 To result.recodeNumber
 
-                command = ChrW(&H2S) + "GC" + vbTab + result.idNumber.ToString + vbTab + i.ToString + ChrW(&H3S)
+                command = ChrW(&H2) + "GC" + vbTab + result.idNumber + vbTab + i.ToString + ChrW(&H3)
                 txtResponse.AppendText("送信: " + command + vbCrLf)
                 Do
                     result = TCPClient(enc.GetBytes(command))
@@ -276,13 +276,13 @@ Public Class frmMain
 
                     ms.Write(resBytes, 0, resSize)
                     'データがある限り、またETXを受信するまで読み取りを繰り返す
-                Loop While (ns.DataAvailable = True) OrElse Array.IndexOf(ms.ToArray(), CByte(&H3S)) < 0
+                Loop While (ns.DataAvailable = True) OrElse Array.IndexOf(ms.ToArray(), CByte(&H3)) < 0
 
                 Dim receiveData As String = enc.GetString(ms.ToArray())
                 ' Drops the leading STX and cuts at the first ETX, e.g. STX "GS<tab>0<tab>12<tab>1"
                 ' ETX becomes "GS<tab>0<tab>12<tab>1"; a reply with no ETX ends in the read timeout,
                 ' which the catch below reports.
-                receiveData = receiveData.Substring(1, receiveData.IndexOf(ChrW(&H3S)) - 1)
+                receiveData = receiveData.Substring(1, receiveData.IndexOf(ChrW(&H3)) - 1)
 
                 Dim lab() As String
                 lab = receiveData.Split(vbTab)
