@@ -26,7 +26,7 @@ Public Class frmMain
         ''' <summary>
         '''　レコード数
         ''' </summary>
-        Public recodeNumber As Integer
+        Public recordNumber As Integer
 
         Public printerCommandText As String
 
@@ -105,7 +105,7 @@ Public Class frmMain
 
             System.Threading.Thread.Sleep(300)
 
-            command = ChrW(&H2) + "GS" + vbTab + result.idNumber + vbTab & result.recodeNumber & ChrW(&H3)
+            command = ChrW(&H2) + "GS" + vbTab + result.idNumber + vbTab & result.recordNumber & ChrW(&H3)
             txtResponse.AppendText("送信: " + command + vbCrLf)
             ' Polls every 300 ms on the UI thread while the code is 5, 11 or 60, with no retry
             ' limit.
@@ -173,7 +173,7 @@ Public Class frmMain
             Dim count As Integer
             ' Records are requested from 1; a record count of 0 sends no GC and leaves commandData
             ' empty.
-            For i = 1 To result.recodeNumber
+            For i = 1 To result.recordNumber
 
                 command = ChrW(&H2) + "GC" + vbTab + result.idNumber + vbTab + i.ToString + ChrW(&H3)
                 txtResponse.AppendText("送信: " + command + vbCrLf)
@@ -284,19 +284,19 @@ Public Class frmMain
                 ' which the catch below reports.
                 receiveData = receiveData.Substring(1, receiveData.IndexOf(ChrW(&H3)) - 1)
 
-                Dim lab() As String
-                lab = receiveData.Split(vbTab)
+                Dim fields() As String
+                fields = receiveData.Split(vbTab)
 
                 txtResponse.AppendText("受信: " + receiveData + vbCrLf)
 
-                result.commandType = lab(0)
+                result.commandType = fields(0)
                 ' Text is converted to Integer implicitly, so a non-numeric field or a missing tab
                 ' field throws and ends in the catch with an empty commandType.
-                result.responseCode = lab(1)
-                result.idNumber = lab(2)
-                result.recodeNumber = lab(3)
+                result.responseCode = fields(1)
+                result.idNumber = fields(2)
+                result.recordNumber = fields(3)
                 If result.commandType = "GC" Then
-                    result.printerCommandText = lab(4)
+                    result.printerCommandText = fields(4)
                     If IsNumeric(result.printerCommandText) Then
                         ' For GC, the fifth field is the byte count; an upper bound of count - 1 gives
                         ' exactly count bytes.
