@@ -33,7 +33,7 @@ Public Class frmMain
         Public printerCommand() As Byte
     End Structure
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         '一般的なLNXレイアウトをサーバー印字
         txtSLayoutFile.Text = "sample1.mllayx"
@@ -54,7 +54,7 @@ Public Class frmMain
     ''' <summary>
     ''' Type 1 sends a file name instead of CSV data, so the label changes.
     ''' </summary>
-    Private Sub cmbDataType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSType.SelectedIndexChanged
+    Private Sub cmbSType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSType.SelectedIndexChanged
         Select Case (cmbSType.SelectedIndex)
             Case 0
                 Me.Label3.Text = "データ"
@@ -68,7 +68,7 @@ Public Class frmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub btnPrintOut_Click(sender As Object, e As EventArgs) Handles btnServerPrint.Click
+    Private Sub btnServerPrint_Click(sender As Object, e As EventArgs) Handles btnServerPrint.Click
         ' Both buttons stay disabled while the job runs, so no second job starts from DoEvents
         ' during a request.
         btnServerPrint.Enabled = False
